@@ -1,0 +1,135 @@
+using System;
+using Microsoft.CSharp;
+using System.Windows.Forms;
+using GARLEDOR;
+using System.Runtime.InteropServices;
+using System.Security.Permissions;
+
+
+namespace AxGARLEDOR
+{
+    public class __TimyUSB_MessageEvent
+    {
+        /// <summary>
+        /// This field is public and writable so a handler can replace the text, which Message then
+        /// hands back to the control.
+        /// </summary>
+        public string text;
+        public __TimyUSB_MessageEvent(string text)
+        {
+            this.text = text;
+        }
+    }
+
+    public class __TimyUSB_USBInputEvent
+    {
+        /// <summary>
+        /// This field is writable so a handler can rewrite the received data, which USBInput then
+        /// returns through its ref parameter.
+        /// </summary>
+        public string data;
+        public __TimyUSB_USBInputEvent(string data)
+        {
+            this.data = data;
+        }
+    }
+
+    /// <summary>
+    /// Receives the control's __TimyUSB notifications and forwards each one to the parent
+    /// AxTimyUSB, with the parent as sender. ClassInterfaceType.None means COM sees only the
+    /// implemented interface.
+    /// </summary>
+    [ClassInterface(ClassInterfaceType.None)]
+    public class AxTimyUSBEventMulticaster : __TimyUSB
+    {
+        private AxTimyUSB parent;
+
+        public AxTimyUSBEventMulticaster(AxTimyUSB parent)
+        {
+            this.parent = parent;
+        }
+
+        public virtual void ConnectionOpen()
+        {
+            EventArgs e = new EventArgs(); 
+            parent.RaiseOnConnectionOpen(parent, e);
+        }
+
+        public virtual void ConnectionClosed()
+        {
+            EventArgs e = new EventArgs(); 
+            parent.RaiseOnConnectionClosed(parent, e);
+        }
+
+        public virtual void Error(ref int code, ref string text)
+        {
+            __TimyUSB_ErrorEvent e = new __TimyUSB_ErrorEvent(code, text);
+            parent.RaiseOnError(parent, e);
+            // The values are copied back only after the handlers have run, so any changes they
+            // made reach the control through the ref parameters.
+            code = e.code;
+            text = e.text;
+        }
+
+        public virtual void ErrorInternal(ref int code, ref string text)
+        {
+            __TimyUSB_ErrorInternalEvent e = new __TimyUSB_ErrorInternalEvent(code, text);
+            parent.RaiseOnErrorInternal(parent, e);
+            code = e.code;
+            text = e.text;
+        }
+
+        public virtual void Message(ref string text)
+        {
+            __TimyUSB_MessageEvent e = new __TimyUSB_MessageEvent(text);
+            parent.RaiseOnMessage(parent, e);
+            text = e.text;
+        }
+
+        public virtual void PnPConnect()
+        {
+            EventArgs e = new EventArgs(); 
+            parent.RaiseOnPnPConnect(parent, e);
+        }
+
+        public virtual void PnPRemove()
+        {
+            EventArgs e = new EventArgs(); 
+            parent.RaiseOnPnPRemove(parent, e);
+        }
+
+        public virtual void Progress(ref int numBytes, ref int maxNumBytes)
+        {
+            __TimyUSB_ProgressEvent e = new __TimyUSB_ProgressEvent(numBytes, maxNumBytes);
+            parent.RaiseOnProgress(parent, e);
+            // Handlers may change both counts, and the changed values are returned to the control.
+            numBytes = e.numBytes;
+            maxNumBytes = e.maxNumBytes;
+        }
+
+        public virtual void SendComplete()
+        {
+            EventArgs e = new EventArgs(); 
+            parent.RaiseOnSendComplete(parent, e);
+        }
+
+        public virtual void UpdateCompleted()
+        {
+            EventArgs e = new EventArgs(); 
+            parent.RaiseOnUpdateCompleted(parent, e);
+        }
+
+        public virtual void USBInput(ref string data)
+        {
+            __TimyUSB_USBInputEvent e = new __TimyUSB_USBInputEvent(data);
+            parent.RaiseOnUSBInput(parent, e);
+            data = e.data;
+        }
+
+        public virtual void USBInputRaw()
+        {
+            EventArgs e = new EventArgs(); 
+            parent.RaiseOnUSBInputRaw(parent, e);
+        }
+    };
+}

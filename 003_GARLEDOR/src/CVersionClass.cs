@@ -1,0 +1,17 @@
+namespace GARLEDOR
+{
+    using System;
+    using System.Runtime.CompilerServices;
+    using System.Runtime.InteropServices;
+
+    [ComImport, Guid("E4156F1A-BE55-45D3-866F-75B63E85231C"), ClassInterface((short) 0)]
+    public class CVersionClass : _CVersion, CVersion
+    {
+        /// <summary>
+        /// Late-bound through the runtime; the result is marshaled from a BSTR into a managed
+        /// string.
+        /// </summary>
+        [DispId(0x60030001), MethodImpl(MethodImplOptions.InternalCall)][return: MarshalAs(UnmanagedType.BStr)]
+        public virtual extern string AsString();
+    }
+}

@@ -18,6 +18,19 @@ namespace GARLEDOR
         /// Each DispId here must equal the one on the matching _TimyUSB member, since late-bound
         /// callers dispatch by that number rather than by name.
         /// </summary>
+        [DispId(0x68000000)]
+        public virtual extern string RawChunk
+        {
+            [MethodImpl(MethodImplOptions.InternalCall)]
+            [return: MarshalAs(UnmanagedType.BStr)]
+            get;
+        }
+        [DispId(0x68000001)]
+        public virtual extern int NumDevices
+        {
+            [MethodImpl(MethodImplOptions.InternalCall)]
+            get;
+        }
         [DispId(1610809349)]
         [MethodImpl(MethodImplOptions.InternalCall)]
         public virtual extern int BulkWriteBufferSize();
@@ -122,6 +135,18 @@ namespace GARLEDOR
         [DispId(1610809398)]
         [return: MarshalAs(UnmanagedType.Interface)]
         public virtual extern CVersion Version();
+        public virtual extern event __TimyUSB_ConnectionOpenEventHandler ConnectionOpen;
+        public virtual extern event __TimyUSB_ConnectionClosedEventHandler ConnectionClosed;
+        public virtual extern event __TimyUSB_ErrorEventHandler Error;
+        public virtual extern event __TimyUSB_ErrorInternalEventHandler ErrorInternal;
+        public virtual extern event __TimyUSB_MessageEventHandler Message;
+        public virtual extern event __TimyUSB_PnPConnectEventHandler PnPConnect;
+        public virtual extern event __TimyUSB_PnPRemoveEventHandler PnPRemove;
+        public virtual extern event __TimyUSB_ProgressEventHandler Progress;
+        public virtual extern event __TimyUSB_SendCompleteEventHandler SendComplete;
+        public virtual extern event __TimyUSB_UpdateCompletedEventHandler UpdateCompleted;
+        public virtual extern event __TimyUSB_USBInputEventHandler USBInput;
+        public virtual extern event __TimyUSB_USBInputRawEventHandler USBInputRaw;
     }
     /// <summary>
     /// Hidden dual interface behind the version object; its single member's DispId and position
@@ -143,6 +168,19 @@ namespace GARLEDOR
     [ComImport, TypeLibType(TypeLibTypeFlags.FHidden | TypeLibTypeFlags.FDual | TypeLibTypeFlags.FNonExtensible | TypeLibTypeFlags.FDispatchable), Guid("4B3985C7-C3AF-48F2-A560-6F71F97C3E11")]
     public interface _TimyUSB
     {
+        [DispId(0x68000000)]
+        string RawChunk
+        {
+            [MethodImpl(MethodImplOptions.InternalCall)]
+            [return: MarshalAs(UnmanagedType.BStr)]
+            get;
+        }
+        [DispId(0x68000001)]
+        int NumDevices
+        {
+            [MethodImpl(MethodImplOptions.InternalCall)]
+            get;
+        }
         [DispId(1610809349)]
         [MethodImpl(MethodImplOptions.InternalCall)]
         int BulkWriteBufferSize();
@@ -241,6 +279,40 @@ namespace GARLEDOR
         [DispId(1610809398)]
         [return: MarshalAs(UnmanagedType.Interface)]
         CVersion Version();
+    }
+    /// <summary>
+    /// Coclass interface of the version object, as returned by _TimyUSB.Version.
+    /// </summary>
+    [ComImport, Guid("2562B36B-5A5A-40C5-873D-7FC4BC1292DC"), CoClass(typeof(CVersionClass))]
+    public interface CVersion : _CVersion
+    {
+    }
+    /// <summary>
+    /// Coclass interface of the control: its methods and its events.
+    /// </summary>
+    [ComImport, Guid("4B3985C7-C3AF-48F2-A560-6F71F97C3E11"), CoClass(typeof(TimyUSBClass))]
+    public interface TimyUSB : _TimyUSB, __TimyUSB_Event
+    {
+    }
+    /// <summary>
+    /// Managed events of the __TimyUSB source interface; the runtime serves them through a
+    /// __TimyUSB_EventProvider over the control's connection point container.
+    /// </summary>
+    [ComEventInterface(typeof(__TimyUSB), typeof(__TimyUSB_EventProvider)), TypeLibType(TypeLibTypeFlags.FHidden), ComVisible(false)]
+    public interface __TimyUSB_Event
+    {
+        event __TimyUSB_ConnectionOpenEventHandler ConnectionOpen;
+        event __TimyUSB_ConnectionClosedEventHandler ConnectionClosed;
+        event __TimyUSB_ErrorEventHandler Error;
+        event __TimyUSB_ErrorInternalEventHandler ErrorInternal;
+        event __TimyUSB_MessageEventHandler Message;
+        event __TimyUSB_PnPConnectEventHandler PnPConnect;
+        event __TimyUSB_PnPRemoveEventHandler PnPRemove;
+        event __TimyUSB_ProgressEventHandler Progress;
+        event __TimyUSB_SendCompleteEventHandler SendComplete;
+        event __TimyUSB_UpdateCompletedEventHandler UpdateCompleted;
+        event __TimyUSB_USBInputEventHandler USBInput;
+        event __TimyUSB_USBInputRawEventHandler USBInputRaw;
     }
     /// <summary>
     /// A pure IDispatch event interface. Its members are invoked by DispId, 1 to 12, not by

@@ -93,7 +93,7 @@ namespace GarleDorStubs
             for (int sent = 0; sent < image.Length;)
             {
                 int chunk = Math.Min(BulkWriteBufferSize(), image.Length - sent);
-                Flash.AddRange(image.Skip(sent).Take(chunk));
+                Flash.AddRange(new ArraySegment<byte>(image, sent, chunk));
                 sent += chunk;
                 int numBytes = sent, maxNumBytes = image.Length;
                 if (progressOn)

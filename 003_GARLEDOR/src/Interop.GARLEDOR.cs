@@ -473,6 +473,17 @@ try{            if( m_aEventSinkHelpers != null ){
             // container. Nothing is looked up until the first add call.
             m_ConnectionPointContainer= (System.Runtime.InteropServices.ComTypes.IConnectionPointContainer)container;
         }
+        ~__TimyUSB_EventProvider(){
+            // Unadvises every listed helper and releases the connection point. A finalizer must not
+            // throw, so a failing Unadvise or release is ignored.
+            System.Threading.Monitor.Enter(this);
+try{            if( m_ConnectionPoint != null ){
+                foreach( __TimyUSB_SinkHelper sh in m_aEventSinkHelpers ){
+                    m_ConnectionPoint.Unadvise( sh.m_dwCookie );
+                }
+                Marshal.ReleaseComObject(m_ConnectionPoint);
+            }
+        }catch(Exception){}finally{System.Threading.Monitor.Exit(this);}    }
         public void Dispose(){
             // Runs Finalize on this instance through reflection, then suppresses finalization so
             // the garbage collector does not run it a second time.

@@ -69,6 +69,15 @@ public class EventProviderTests
     }
 
     [Fact]
+    public void DisposeUnadvisesEveryHelper()
+    {
+        events.ConnectionOpen += Opened;
+        ((IDisposable) events).Dispose();
+        device.OpenConnection(0);
+        Assert.Empty(seen);
+    }
+
+    [Fact]
     public void ARemoveWithNothingAddedDoesNothing()
     {
         __TimyUSB_Event fresh = NewEvents();

@@ -611,103 +611,114 @@ namespace AxGARLEDOR
         }
 
         /// <summary>
-        /// The raise methods read the delegate field without the event lock, so a handler removed
-        /// on another thread can still run once, or the field can become null between the check and
-        /// the call.
+        /// The raise methods read the delegate field once, without the event lock, so a handler
+        /// removed on another thread can still run once.
         /// </summary>
         internal void RaiseOnConnectionOpen(object sender, EventArgs e)
         {
-            if (this.connectionOpen != null)
+            EventHandler handler = this.connectionOpen;
+            if (handler != null)
             {
-                this.connectionOpen(sender, e);
+                handler(sender, e);
             }
         }
 
         internal void RaiseOnConnectionClosed(object sender, EventArgs e)
         {
-            if (this.connectionClosed != null)
+            EventHandler handler = this.connectionClosed;
+            if (handler != null)
             {
-                this.connectionClosed(sender, e);
+                handler(sender, e);
             }
         }
 
         internal void RaiseOnError(object sender, __TimyUSB_ErrorEvent e)
         {
-            if (this.error != null)
+            __TimyUSB_ErrorEventHandler handler = this.error;
+            if (handler != null)
             {
-                this.error(sender, e);
+                handler(sender, e);
             }
         }
 
         internal void RaiseOnErrorInternal(object sender, __TimyUSB_ErrorInternalEvent e)
         {
-            if (this.errorInternal != null)
+            __TimyUSB_ErrorInternalEventHandler handler = this.errorInternal;
+            if (handler != null)
             {
-                this.errorInternal(sender, e);
+                handler(sender, e);
             }
         }
 
         internal void RaiseOnMessage(object sender, __TimyUSB_MessageEvent e)
         {
-            if (this.message != null)
+            __TimyUSB_MessageEventHandler handler = this.message;
+            if (handler != null)
             {
-                this.message(sender, e);
+                handler(sender, e);
             }
         }
 
         internal void RaiseOnPnPConnect(object sender, EventArgs e)
         {
-            if (this.pnpConnect != null)
+            EventHandler handler = this.pnpConnect;
+            if (handler != null)
             {
-                this.pnpConnect(sender, e);
+                handler(sender, e);
             }
         }
 
         internal void RaiseOnPnPRemove(object sender, EventArgs e)
         {
-            if (this.pnpRemove != null)
+            EventHandler handler = this.pnpRemove;
+            if (handler != null)
             {
-                this.pnpRemove(sender, e);
+                handler(sender, e);
             }
         }
 
         internal void RaiseOnProgress(object sender, __TimyUSB_ProgressEvent e)
         {
-            if (this.progress != null)
+            __TimyUSB_ProgressEventHandler handler = this.progress;
+            if (handler != null)
             {
-                this.progress(sender, e);
+                handler(sender, e);
             }
         }
 
         internal void RaiseOnSendComplete(object sender, EventArgs e)
         {
-            if (this.sendComplete != null)
+            EventHandler handler = this.sendComplete;
+            if (handler != null)
             {
-                this.sendComplete(sender, e);
+                handler(sender, e);
             }
         }
 
         internal void RaiseOnUpdateCompleted(object sender, EventArgs e)
         {
-            if (this.updateCompleted != null)
+            EventHandler handler = this.updateCompleted;
+            if (handler != null)
             {
-                this.updateCompleted(sender, e);
+                handler(sender, e);
             }
         }
 
         internal void RaiseOnUSBInput(object sender, __TimyUSB_USBInputEvent e)
         {
-            if (this.usbInput != null)
+            __TimyUSB_USBInputEventHandler handler = this.usbInput;
+            if (handler != null)
             {
-                this.usbInput(sender, e);
+                handler(sender, e);
             }
         }
 
         internal void RaiseOnUSBInputRaw(object sender, EventArgs e)
         {
-            if (this.usbInputRaw != null)
+            EventHandler handler = this.usbInputRaw;
+            if (handler != null)
             {
-                this.usbInputRaw(sender, e);
+                handler(sender, e);
             }
         }
     }

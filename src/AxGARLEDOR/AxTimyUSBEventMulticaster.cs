@@ -8,32 +8,6 @@ using System.Security.Permissions;
 
 namespace AxGARLEDOR
 {
-    public class __TimyUSB_MessageEvent
-    {
-        /// <summary>
-        /// This field is public and writable so a handler can replace the text, which Message then
-        /// hands back to the control.
-        /// </summary>
-        public string text;
-        public __TimyUSB_MessageEvent(string text)
-        {
-            this.text = text;
-        }
-    }
-
-    public class __TimyUSB_USBInputEvent
-    {
-        /// <summary>
-        /// This field is writable so a handler can rewrite the received data, which USBInput then
-        /// returns through its ref parameter.
-        /// </summary>
-        public string data;
-        public __TimyUSB_USBInputEvent(string data)
-        {
-            this.data = data;
-        }
-    }
-
     /// <summary>
     /// Receives the control's __TimyUSB notifications and forwards each one to the parent
     /// AxTimyUSB, with the parent as sender. ClassInterfaceType.None means COM sees only the

@@ -225,8 +225,7 @@ namespace AxGARLEDOR
             {
                 throw new AxHost.InvalidActiveXStateException(nameof(BulkWriteBufferSize), AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int num = this.ocx.BulkWriteBufferSize();
-            return num;
+            return this.ocx.BulkWriteBufferSize();
         }
 
         /// <summary>
@@ -250,8 +249,7 @@ namespace AxGARLEDOR
             {
                 throw new AxHost.InvalidActiveXStateException(nameof(ConnectionStateAsString), AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string text = this.ocx.ConnectionStateAsString();
-            return text;
+            return this.ocx.ConnectionStateAsString();
         }
 
         public virtual bool ConnectionStateDeviceIsConnected()
@@ -260,8 +258,7 @@ namespace AxGARLEDOR
             {
                 throw new AxHost.InvalidActiveXStateException(nameof(ConnectionStateDeviceIsConnected), AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool flag = this.ocx.ConnectionStateDeviceIsConnected();
-            return flag;
+            return this.ocx.ConnectionStateDeviceIsConnected();
         }
 
         public virtual bool ConnectionStateDeviceIsNotConnected()
@@ -270,8 +267,7 @@ namespace AxGARLEDOR
             {
                 throw new AxHost.InvalidActiveXStateException(nameof(ConnectionStateDeviceIsNotConnected), AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool flag = this.ocx.ConnectionStateDeviceIsNotConnected();
-            return flag;
+            return this.ocx.ConnectionStateDeviceIsNotConnected();
         }
 
         public virtual short CloseConnection()
@@ -280,8 +276,7 @@ namespace AxGARLEDOR
             {
                 throw new AxHost.InvalidActiveXStateException(nameof(CloseConnection), AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            short num = this.ocx.CloseConnection();
-            return num;
+            return this.ocx.CloseConnection();
         }
 
         /// <summary>
@@ -323,8 +318,7 @@ namespace AxGARLEDOR
             {
                 throw new AxHost.InvalidActiveXStateException(nameof(FlashStateAsString), AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string text = this.ocx.FlashStateAsString();
-            return text;
+            return this.ocx.FlashStateAsString();
         }
 
         public virtual bool FlashStateIsBad()
@@ -333,8 +327,7 @@ namespace AxGARLEDOR
             {
                 throw new AxHost.InvalidActiveXStateException(nameof(FlashStateIsBad), AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool flag = this.ocx.FlashStateIsBad();
-            return flag;
+            return this.ocx.FlashStateIsBad();
         }
 
         public virtual bool FlashStateIsBlank()
@@ -343,8 +336,7 @@ namespace AxGARLEDOR
             {
                 throw new AxHost.InvalidActiveXStateException(nameof(FlashStateIsBlank), AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool flag = this.ocx.FlashStateIsBlank();
-            return flag;
+            return this.ocx.FlashStateIsBlank();
         }
 
         public virtual bool FlashStateIsFilling()
@@ -353,8 +345,7 @@ namespace AxGARLEDOR
             {
                 throw new AxHost.InvalidActiveXStateException(nameof(FlashStateIsFilling), AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool flag = this.ocx.FlashStateIsFilling();
-            return flag;
+            return this.ocx.FlashStateIsFilling();
         }
 
         public virtual bool FlashStateIsPreparing()
@@ -363,8 +354,7 @@ namespace AxGARLEDOR
             {
                 throw new AxHost.InvalidActiveXStateException(nameof(FlashStateIsPreparing), AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool flag = this.ocx.FlashStateIsPreparing();
-            return flag;
+            return this.ocx.FlashStateIsPreparing();
         }
 
         public virtual bool FlashStateIsUndefined()
@@ -373,8 +363,7 @@ namespace AxGARLEDOR
             {
                 throw new AxHost.InvalidActiveXStateException(nameof(FlashStateIsUndefined), AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool flag = this.ocx.FlashStateIsUndefined();
-            return flag;
+            return this.ocx.FlashStateIsUndefined();
         }
 
         public virtual bool FlashStateIsUpdated()
@@ -383,8 +372,7 @@ namespace AxGARLEDOR
             {
                 throw new AxHost.InvalidActiveXStateException(nameof(FlashStateIsUpdated), AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool flag = this.ocx.FlashStateIsUpdated();
-            return flag;
+            return this.ocx.FlashStateIsUpdated();
         }
 
         /// <summary>
@@ -397,8 +385,7 @@ namespace AxGARLEDOR
             {
                 throw new AxHost.InvalidActiveXStateException(nameof(FlashUpdate), AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int num = this.ocx.FlashUpdate(pn);
-            return num;
+            return this.ocx.FlashUpdate(pn);
         }
 
         public virtual string DriverInfoAPIVersionAsString()
@@ -407,8 +394,7 @@ namespace AxGARLEDOR
             {
                 throw new AxHost.InvalidActiveXStateException(nameof(DriverInfoAPIVersionAsString), AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string text = this.ocx.DriverInfoAPIVersionAsString();
-            return text;
+            return this.ocx.DriverInfoAPIVersionAsString();
         }
 
         public virtual string DriverInfoDriverBuildNumberAsString()
@@ -417,8 +403,7 @@ namespace AxGARLEDOR
             {
                 throw new AxHost.InvalidActiveXStateException(nameof(DriverInfoDriverBuildNumberAsString), AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string text = this.ocx.DriverInfoDriverBuildNumberAsString();
-            return text;
+            return this.ocx.DriverInfoDriverBuildNumberAsString();
         }
 
         public virtual string DriverInfoDriverVersionAsString()
@@ -427,8 +412,7 @@ namespace AxGARLEDOR
             {
                 throw new AxHost.InvalidActiveXStateException(nameof(DriverInfoDriverVersionAsString), AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string text = this.ocx.DriverInfoDriverVersionAsString();
-            return text;
+            return this.ocx.DriverInfoDriverVersionAsString();
         }
 
         public virtual string DriverInfoFlagsAsString()
@@ -437,8 +421,7 @@ namespace AxGARLEDOR
             {
                 throw new AxHost.InvalidActiveXStateException(nameof(DriverInfoFlagsAsString), AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string text = this.ocx.DriverInfoFlagsAsString();
-            return text;
+            return this.ocx.DriverInfoFlagsAsString();
         }
 
         public virtual void Init()
@@ -456,8 +439,7 @@ namespace AxGARLEDOR
             {
                 throw new AxHost.InvalidActiveXStateException(nameof(LogIsOn), AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool flag = this.ocx.LogIsOn();
-            return flag;
+            return this.ocx.LogIsOn();
         }
 
         public virtual void LogSwitchOff()
@@ -484,8 +466,7 @@ namespace AxGARLEDOR
             {
                 throw new AxHost.InvalidActiveXStateException(nameof(NumWriteErrors), AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int num = this.ocx.NumWriteErrors();
-            return num;
+            return this.ocx.NumWriteErrors();
         }
 
         /// <summary>
@@ -498,8 +479,7 @@ namespace AxGARLEDOR
             {
                 throw new AxHost.InvalidActiveXStateException(nameof(OpenConnection), AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            short num = this.ocx.OpenConnection(deviceNbr);
-            return num;
+            return this.ocx.OpenConnection(deviceNbr);
         }
 
         public virtual bool ProgressEventIsOn()
@@ -508,8 +488,7 @@ namespace AxGARLEDOR
             {
                 throw new AxHost.InvalidActiveXStateException(nameof(ProgressEventIsOn), AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool flag = this.ocx.ProgressEventIsOn();
-            return flag;
+            return this.ocx.ProgressEventIsOn();
         }
 
         public virtual void ProgressEventSwitchOff()
@@ -540,8 +519,7 @@ namespace AxGARLEDOR
             {
                 throw new AxHost.InvalidActiveXStateException(nameof(SendCommand), AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int num = this.ocx.SendCommand(command);
-            return num;
+            return this.ocx.SendCommand(command);
         }
 
         public virtual int USBStatusLast()
@@ -550,8 +528,7 @@ namespace AxGARLEDOR
             {
                 throw new AxHost.InvalidActiveXStateException(nameof(USBStatusLast), AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int num = this.ocx.USBStatusLast();
-            return num;
+            return this.ocx.USBStatusLast();
         }
 
         public virtual string USBStatusLastAsString()
@@ -560,8 +537,7 @@ namespace AxGARLEDOR
             {
                 throw new AxHost.InvalidActiveXStateException(nameof(USBStatusLastAsString), AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string text = this.ocx.USBStatusLastAsString();
-            return text;
+            return this.ocx.USBStatusLastAsString();
         }
 
         public virtual CVersion Version()
@@ -570,8 +546,7 @@ namespace AxGARLEDOR
             {
                 throw new AxHost.InvalidActiveXStateException(nameof(Version), AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            CVersion version = this.ocx.Version();
-            return version;
+            return this.ocx.Version();
         }
         
         /// <summary>
@@ -588,8 +563,7 @@ namespace AxGARLEDOR
                 {
                     throw new AxHost.InvalidActiveXStateException(nameof(NumDevices), AxHost.ActiveXInvokeKind.PropertyGet);
                 }
-                int iOCX = this.ocx.NumDevices;
-                return iOCX;
+                return this.ocx.NumDevices;
             }
         }
 
@@ -605,8 +579,7 @@ namespace AxGARLEDOR
                 {
                     throw new AxHost.InvalidActiveXStateException(nameof(RawChunk), AxHost.ActiveXInvokeKind.PropertyGet);
                 }
-                string text = this.ocx.RawChunk;
-                return text;
+                return this.ocx.RawChunk;
             }
         }
 

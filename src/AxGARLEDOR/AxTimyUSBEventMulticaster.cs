@@ -1,9 +1,7 @@
 using System;
-using Microsoft.CSharp;
 using System.Windows.Forms;
 using GARLEDOR;
 using System.Runtime.InteropServices;
-using System.Security.Permissions;
 
 
 namespace AxGARLEDOR
@@ -25,14 +23,12 @@ namespace AxGARLEDOR
 
         public virtual void ConnectionOpen()
         {
-            EventArgs e = new EventArgs(); 
-            parent.RaiseOnConnectionOpen(parent, e);
+            parent.RaiseOnConnectionOpen(parent, new EventArgs());
         }
 
         public virtual void ConnectionClosed()
         {
-            EventArgs e = new EventArgs(); 
-            parent.RaiseOnConnectionClosed(parent, e);
+            parent.RaiseOnConnectionClosed(parent, new EventArgs());
         }
 
         public virtual void Error(ref int code, ref string text)
@@ -62,14 +58,12 @@ namespace AxGARLEDOR
 
         public virtual void PnPConnect()
         {
-            EventArgs e = new EventArgs(); 
-            parent.RaiseOnPnPConnect(parent, e);
+            parent.RaiseOnPnPConnect(parent, new EventArgs());
         }
 
         public virtual void PnPRemove()
         {
-            EventArgs e = new EventArgs(); 
-            parent.RaiseOnPnPRemove(parent, e);
+            parent.RaiseOnPnPRemove(parent, new EventArgs());
         }
 
         public virtual void Progress(ref int numBytes, ref int maxNumBytes)
@@ -83,14 +77,12 @@ namespace AxGARLEDOR
 
         public virtual void SendComplete()
         {
-            EventArgs e = new EventArgs(); 
-            parent.RaiseOnSendComplete(parent, e);
+            parent.RaiseOnSendComplete(parent, new EventArgs());
         }
 
         public virtual void UpdateCompleted()
         {
-            EventArgs e = new EventArgs(); 
-            parent.RaiseOnUpdateCompleted(parent, e);
+            parent.RaiseOnUpdateCompleted(parent, new EventArgs());
         }
 
         public virtual void USBInput(ref string data)
@@ -102,8 +94,7 @@ namespace AxGARLEDOR
 
         public virtual void USBInputRaw()
         {
-            EventArgs e = new EventArgs(); 
-            parent.RaiseOnUSBInputRaw(parent, e);
+            parent.RaiseOnUSBInputRaw(parent, new EventArgs());
         }
-    };
+    }
 }

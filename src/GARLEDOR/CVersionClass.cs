@@ -4,7 +4,7 @@ namespace GARLEDOR
     using System.Runtime.CompilerServices;
     using System.Runtime.InteropServices;
 
-    [ComImport, Guid("E4156F1A-BE55-45D3-866F-75B63E85231C"), ClassInterface((short) 0)]
+    [ComImport, Guid("E4156F1A-BE55-45D3-866F-75B63E85231C"), ClassInterface(ClassInterfaceType.None)]
     public class CVersionClass : _CVersion, CVersion
     {
         /// <summary>

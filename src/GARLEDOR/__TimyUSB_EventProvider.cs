@@ -16,14 +16,14 @@ namespace GARLEDOR {
         private System.Collections.ArrayList m_aEventSinkHelpers;
         private System.Runtime.InteropServices.ComTypes.IConnectionPoint m_ConnectionPoint;
         private void Init(){
-            System.Runtime. InteropServices. ComTypes. IConnectionPoint cp;
+            System.Runtime.InteropServices.ComTypes.IConnectionPoint cp;
             System.Guid g;
-            g= new System.Guid( new byte[] { 0x13,0x47,0x37,0x27,0x5f,0x3d,0xca,0x4b,0x99,0xc9,0xa0,0x45,0xa1,0x67,0x31,0x9c});
+            g= typeof(__TimyUSB).GUID;
             // The Guid names the event interface to connect to. If the container rejects it, the
             // failing HRESULT surfaces as an exception. m_ConnectionPoint then stays null, and the
             // next add call retries Init.
             m_ConnectionPointContainer.FindConnectionPoint( ref g, out cp);
-            m_ConnectionPoint = (System.Runtime.InteropServices.ComTypes.IConnectionPoint)cp;
+            m_ConnectionPoint = cp;
             // Init runs only while m_ConnectionPoint is null. At that point the list is also null,
             // both at start and after the last remove, so no listed helper is lost here.
             m_aEventSinkHelpers= new System.Collections.ArrayList();
@@ -43,14 +43,14 @@ try{            if( m_ConnectionPoint == null ){
             int cookie= 0;
             // Each subscription gets its own sink and its own Advise call. The source therefore
             // holds one connection per added handler, each with its own cookie.
-            m_ConnectionPoint.Advise( (object)sh, out cookie );
+            m_ConnectionPoint.Advise( sh, out cookie );
             // The cookie is kept on the helper so that remove can pass it to Unadvise for this
             // connection alone.
             sh.m_dwCookie= cookie;
             sh.m_ConnectionOpenDelegate= handler;
             // The helper is listed only after Advise returns. If Advise throws, the list and the
             // connection point are left as they were.
-            m_aEventSinkHelpers.Add((object)sh );
+            m_aEventSinkHelpers.Add( sh );
         }finally{System.Threading.Monitor.Exit(this);}    }
         public void remove_ConnectionOpen(__TimyUSB_ConnectionOpenEventHandler handler){
             System.Threading.Monitor.Enter(this);
@@ -101,10 +101,10 @@ try{            if( m_ConnectionPoint == null ){
             }
             __TimyUSB_SinkHelper sh= new __TimyUSB_SinkHelper();
             int cookie= 0;
-            m_ConnectionPoint.Advise( (object)sh, out cookie );
+            m_ConnectionPoint.Advise( sh, out cookie );
             sh.m_dwCookie= cookie;
             sh.m_ConnectionClosedDelegate= handler;
-            m_aEventSinkHelpers.Add((object)sh );
+            m_aEventSinkHelpers.Add( sh );
         }finally{System.Threading.Monitor.Exit(this);}    }
         /// <summary>
         /// Same pattern as remove_ConnectionOpen, matching on the ConnectionClosed slot only.
@@ -138,10 +138,10 @@ try{            if( m_ConnectionPoint == null ){
             }
             __TimyUSB_SinkHelper sh= new __TimyUSB_SinkHelper();
             int cookie= 0;
-            m_ConnectionPoint.Advise( (object)sh, out cookie );
+            m_ConnectionPoint.Advise( sh, out cookie );
             sh.m_dwCookie= cookie;
             sh.m_ErrorDelegate= handler;
-            m_aEventSinkHelpers.Add((object)sh );
+            m_aEventSinkHelpers.Add( sh );
         }finally{System.Threading.Monitor.Exit(this);}    }
         public void remove_Error(__TimyUSB_ErrorEventHandler handler){
             System.Threading.Monitor.Enter(this);
@@ -172,10 +172,10 @@ try{            if( m_ConnectionPoint == null ){
             }
             __TimyUSB_SinkHelper sh= new __TimyUSB_SinkHelper();
             int cookie= 0;
-            m_ConnectionPoint.Advise( (object)sh, out cookie );
+            m_ConnectionPoint.Advise( sh, out cookie );
             sh.m_dwCookie= cookie;
             sh.m_ErrorInternalDelegate= handler;
-            m_aEventSinkHelpers.Add((object)sh );
+            m_aEventSinkHelpers.Add( sh );
         }finally{System.Threading.Monitor.Exit(this);}    }
         public void remove_ErrorInternal(__TimyUSB_ErrorInternalEventHandler handler){
             System.Threading.Monitor.Enter(this);
@@ -206,10 +206,10 @@ try{            if( m_ConnectionPoint == null ){
             }
             __TimyUSB_SinkHelper sh= new __TimyUSB_SinkHelper();
             int cookie= 0;
-            m_ConnectionPoint.Advise( (object)sh, out cookie );
+            m_ConnectionPoint.Advise( sh, out cookie );
             sh.m_dwCookie= cookie;
             sh.m_MessageDelegate= handler;
-            m_aEventSinkHelpers.Add((object)sh );
+            m_aEventSinkHelpers.Add( sh );
         }finally{System.Threading.Monitor.Exit(this);}    }
         public void remove_Message(__TimyUSB_MessageEventHandler handler){
             System.Threading.Monitor.Enter(this);
@@ -240,10 +240,10 @@ try{            if( m_ConnectionPoint == null ){
             }
             __TimyUSB_SinkHelper sh= new __TimyUSB_SinkHelper();
             int cookie= 0;
-            m_ConnectionPoint.Advise( (object)sh, out cookie );
+            m_ConnectionPoint.Advise( sh, out cookie );
             sh.m_dwCookie= cookie;
             sh.m_PnPConnectDelegate= handler;
-            m_aEventSinkHelpers.Add((object)sh );
+            m_aEventSinkHelpers.Add( sh );
         }finally{System.Threading.Monitor.Exit(this);}    }
         public void remove_PnPConnect(__TimyUSB_PnPConnectEventHandler handler){
             System.Threading.Monitor.Enter(this);
@@ -274,10 +274,10 @@ try{            if( m_ConnectionPoint == null ){
             }
             __TimyUSB_SinkHelper sh= new __TimyUSB_SinkHelper();
             int cookie= 0;
-            m_ConnectionPoint.Advise( (object)sh, out cookie );
+            m_ConnectionPoint.Advise( sh, out cookie );
             sh.m_dwCookie= cookie;
             sh.m_PnPRemoveDelegate= handler;
-            m_aEventSinkHelpers.Add((object)sh );
+            m_aEventSinkHelpers.Add( sh );
         }finally{System.Threading.Monitor.Exit(this);}    }
         public void remove_PnPRemove(__TimyUSB_PnPRemoveEventHandler handler){
             System.Threading.Monitor.Enter(this);
@@ -308,10 +308,10 @@ try{            if( m_ConnectionPoint == null ){
             }
             __TimyUSB_SinkHelper sh= new __TimyUSB_SinkHelper();
             int cookie= 0;
-            m_ConnectionPoint.Advise( (object)sh, out cookie );
+            m_ConnectionPoint.Advise( sh, out cookie );
             sh.m_dwCookie= cookie;
             sh.m_ProgressDelegate= handler;
-            m_aEventSinkHelpers.Add((object)sh );
+            m_aEventSinkHelpers.Add( sh );
         }finally{System.Threading.Monitor.Exit(this);}    }
         public void remove_Progress(__TimyUSB_ProgressEventHandler handler){
             System.Threading.Monitor.Enter(this);
@@ -342,10 +342,10 @@ try{            if( m_ConnectionPoint == null ){
             }
             __TimyUSB_SinkHelper sh= new __TimyUSB_SinkHelper();
             int cookie= 0;
-            m_ConnectionPoint.Advise( (object)sh, out cookie );
+            m_ConnectionPoint.Advise( sh, out cookie );
             sh.m_dwCookie= cookie;
             sh.m_SendCompleteDelegate= handler;
-            m_aEventSinkHelpers.Add((object)sh );
+            m_aEventSinkHelpers.Add( sh );
         }finally{System.Threading.Monitor.Exit(this);}    }
         public void remove_SendComplete(__TimyUSB_SendCompleteEventHandler handler){
             System.Threading.Monitor.Enter(this);
@@ -376,10 +376,10 @@ try{            if( m_ConnectionPoint == null ){
             }
             __TimyUSB_SinkHelper sh= new __TimyUSB_SinkHelper();
             int cookie= 0;
-            m_ConnectionPoint.Advise( (object)sh, out cookie );
+            m_ConnectionPoint.Advise( sh, out cookie );
             sh.m_dwCookie= cookie;
             sh.m_UpdateCompletedDelegate= handler;
-            m_aEventSinkHelpers.Add((object)sh );
+            m_aEventSinkHelpers.Add( sh );
         }finally{System.Threading.Monitor.Exit(this);}    }
         public void remove_UpdateCompleted(__TimyUSB_UpdateCompletedEventHandler handler){
             System.Threading.Monitor.Enter(this);
@@ -410,10 +410,10 @@ try{            if( m_ConnectionPoint == null ){
             }
             __TimyUSB_SinkHelper sh= new __TimyUSB_SinkHelper();
             int cookie= 0;
-            m_ConnectionPoint.Advise( (object)sh, out cookie );
+            m_ConnectionPoint.Advise( sh, out cookie );
             sh.m_dwCookie= cookie;
             sh.m_USBInputDelegate= handler;
-            m_aEventSinkHelpers.Add((object)sh );
+            m_aEventSinkHelpers.Add( sh );
         }finally{System.Threading.Monitor.Exit(this);}    }
         public void remove_USBInput(__TimyUSB_USBInputEventHandler handler){
             System.Threading.Monitor.Enter(this);
@@ -444,10 +444,10 @@ try{            if( m_ConnectionPoint == null ){
             }
             __TimyUSB_SinkHelper sh= new __TimyUSB_SinkHelper();
             int cookie= 0;
-            m_ConnectionPoint.Advise( (object)sh, out cookie );
+            m_ConnectionPoint.Advise( sh, out cookie );
             sh.m_dwCookie= cookie;
             sh.m_USBInputRawDelegate= handler;
-            m_aEventSinkHelpers.Add((object)sh );
+            m_aEventSinkHelpers.Add( sh );
         }finally{System.Threading.Monitor.Exit(this);}    }
         public void remove_USBInputRaw(__TimyUSB_USBInputRawEventHandler handler){
             System.Threading.Monitor.Enter(this);

@@ -43,13 +43,13 @@ namespace GARLEDOR {
       public __TimyUSB_USBInputRawEventHandler m_USBInputRawDelegate;
         
       public void ConnectionOpen() {
-          if ((this.m_ConnectionOpenDelegate != null)) {
+          if (this.m_ConnectionOpenDelegate != null) {
               this.m_ConnectionOpenDelegate();
           }
           }
         
       public void ConnectionClosed() {
-          if ((this.m_ConnectionClosedDelegate != null)) {
+          if (this.m_ConnectionClosedDelegate != null) {
               this.m_ConnectionClosedDelegate();
           }
           }
@@ -58,32 +58,32 @@ namespace GARLEDOR {
       /// Arguments are passed by reference so a handler may change the code and text seen by the
       /// caller after it returns.
       /// </summary>
-      public void Error(ref int a, ref string b) {
-          if ((this.m_ErrorDelegate != null)) {
-              this.m_ErrorDelegate(ref a, ref b);
+      public void Error(ref int code, ref string text) {
+          if (this.m_ErrorDelegate != null) {
+              this.m_ErrorDelegate(ref code, ref text);
           }
           }
         
-      public void ErrorInternal(ref int a, ref string b) {
-          if ((this.m_ErrorInternalDelegate != null)) {
-              this.m_ErrorInternalDelegate(ref a, ref b);
+      public void ErrorInternal(ref int code, ref string text) {
+          if (this.m_ErrorInternalDelegate != null) {
+              this.m_ErrorInternalDelegate(ref code, ref text);
           }
           }
         
-      public void Message(ref string a) {
-          if ((this.m_MessageDelegate != null)) {
-              this.m_MessageDelegate(ref a);
+      public void Message(ref string text) {
+          if (this.m_MessageDelegate != null) {
+              this.m_MessageDelegate(ref text);
           }
           }
         
       public void PnPConnect() {
-          if ((this.m_PnPConnectDelegate != null)) {
+          if (this.m_PnPConnectDelegate != null) {
               this.m_PnPConnectDelegate();
           }
           }
         
       public void PnPRemove() {
-          if ((this.m_PnPRemoveDelegate != null)) {
+          if (this.m_PnPRemoveDelegate != null) {
               this.m_PnPRemoveDelegate();
           }
           }
@@ -91,20 +91,20 @@ namespace GARLEDOR {
       /// <summary>
       /// Both counters are by reference, so changes made by the handler are visible to the caller.
       /// </summary>
-      public void Progress(ref int a, ref int b) {
-          if ((this.m_ProgressDelegate != null)) {
-              this.m_ProgressDelegate(ref a, ref b);
+      public void Progress(ref int numBytes, ref int maxNumBytes) {
+          if (this.m_ProgressDelegate != null) {
+              this.m_ProgressDelegate(ref numBytes, ref maxNumBytes);
           }
           }
         
       public void SendComplete() {
-          if ((this.m_SendCompleteDelegate != null)) {
+          if (this.m_SendCompleteDelegate != null) {
               this.m_SendCompleteDelegate();
           }
           }
         
       public void UpdateCompleted() {
-          if ((this.m_UpdateCompletedDelegate != null)) {
+          if (this.m_UpdateCompletedDelegate != null) {
               this.m_UpdateCompletedDelegate();
           }
           }
@@ -113,9 +113,9 @@ namespace GARLEDOR {
       /// Received text arrives by reference; a handler that reassigns it changes the value the
       /// caller reads back.
       /// </summary>
-      public void USBInput(ref string a) {
-          if ((this.m_USBInputDelegate != null)) {
-              this.m_USBInputDelegate(ref a);
+      public void USBInput(ref string data) {
+          if (this.m_USBInputDelegate != null) {
+              this.m_USBInputDelegate(ref data);
           }
           }
         
@@ -123,7 +123,7 @@ namespace GARLEDOR {
       /// Carries no payload, so a handler only learns that raw input arrived.
       /// </summary>
       public void USBInputRaw() {
-          if ((this.m_USBInputRawDelegate != null)) {
+          if (this.m_USBInputRawDelegate != null) {
               this.m_USBInputRawDelegate();
           }
           }
